@@ -212,7 +212,7 @@ Partial Public Class command : Inherits System.MarshalByRefObject
     Return value
   End Function
 
-  Private Shared Function convert_arrayTo_kvp(ByRef array(,) As Object, ByRef _dict As SortedDictionary(Of Object, Object))
+  Private Shared Function convert_arrayTo_kvp(ByRef array(,) As String, ByRef _dict As SortedDictionary(Of String, String))
     Dim value As Object
     ' UBound(array, 1) is the last row index. A repeated key throws ArgumentException from
     ' SortedDictionary.Add.
