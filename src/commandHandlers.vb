@@ -284,6 +284,11 @@ Module commandHandlers
 
 #Region "Events"
 
+  ' An event is raised only inside its own module, so the shell hands a caught incorrectSyntax here.
+  Public Sub raiseIncorrectSyntax(ByVal ex As incorrectSyntax)
+    RaiseEvent incSyn(ex)
+  End Sub
+
   'incorrectSyntax
   Private Function [_incorrectSyntax_eventhandler](Optional ByRef ex As incorrectSyntax = Nothing)
     If ex Is Nothing Then

@@ -14,6 +14,7 @@ Class incorrectSyntax : Inherits Exception
     ' The message quotes the command name, for example: Incorrect command Syntax entered for
     ' "print".
     MyBase.New("Incorrect command Syntax entered for " & Chr(34) & _cmd & Chr(34))
+    Me.cmd = _cmd
   End Sub
 
 
