@@ -88,8 +88,8 @@ Module commandHandlers
   End Sub
 
   Public Sub [main]()
-    Dim cat As New KeyValuePair(Of String, String)("", "")
-    Dim bird() As KeyValuePair(Of String, String) = {cat, cat}
+    Dim emptyPair As New KeyValuePair(Of String, String)("", "")
+    Dim pairs() As KeyValuePair(Of String, String) = {emptyPair, emptyPair}
 
 
   End Sub
@@ -107,29 +107,29 @@ Module commandHandlers
   'help
   Public Function [help_EventHandler](Optional ByRef params() As String = Nothing, Optional ByRef args() As String = Nothing)
     ' Width left after the 20-column name field and one spare column. With a BufferWidth of 80,
-    ' j is 59.
-    Dim j As Integer = System.Console.BufferWidth - 21
+    ' descriptionWidth is 59.
+    Dim descriptionWidth As Integer = System.Console.BufferWidth - 21
 
     If params Is Nothing Then
       If args Is Nothing Then
         For Each cmd As KeyValuePair(Of String, command) In command.cmdList
 
-          ' Every listed command needs a description; Nothing here throws. With j = 59, a
-          ' 130-character description prints as 59, 59 and 12 characters.
-          If cmd.Value.description.Length > j Then
-            Dim linecount As Integer = cmd.Value.description.Length / j - 1
+          ' Every listed command needs a description; Nothing here throws. With descriptionWidth =
+          ' 59, a 130-character description prints as 59, 59 and 12 characters.
+          If cmd.Value.description.Length > descriptionWidth Then
+            Dim linecount As Integer = cmd.Value.description.Length / descriptionWidth - 1
 
             'first line
-            System.Console.WriteLine("{0,-20}{1}", cmd.Key, cmd.Value.description.Substring(0, j))
+            System.Console.WriteLine("{0,-20}{1}", cmd.Key, cmd.Value.description.Substring(0, descriptionWidth))
 
 
             'next line
-            Dim index As Integer = j
-            ' Starts at j because the first chunk is already printed. Math.Min shortens the last
-            ' chunk to what remains.
+            Dim index As Integer = descriptionWidth
+            ' Starts at descriptionWidth because the first chunk is already printed. Math.Min
+            ' shortens the last chunk to what remains.
             While index < cmd.Value.description.Length
-              System.Console.WriteLine("{0,-20}{1}", " ", cmd.Value.description.Substring(index, Math.Min(j, cmd.Value.description.Length - index)))
-              index += j
+              System.Console.WriteLine("{0,-20}{1}", " ", cmd.Value.description.Substring(index, Math.Min(descriptionWidth, cmd.Value.description.Length - index)))
+              index += descriptionWidth
             End While
             System.Console.WriteLine()
 
