@@ -231,7 +231,7 @@ Module commandHandlers
         ' names print single-quoted, and only args(0) is used.
         If args.Length = 1 Then
           Try
-            System.Console.WriteLine(vbTab & "Setting " & Chr(34) & args(0) & Chr(34) & " = " & Chr(34) & My.Settings(args(0)) & Chr(34))
+            System.Console.WriteLine(vbTab & "Setting " & ControlChars.Quote & args(0) & ControlChars.Quote & " = " & ControlChars.Quote & My.Settings(args(0)) & ControlChars.Quote)
           Catch ex As System.Configuration.SettingsPropertyNotFoundException
             _error.printerror(ex.Message, True, False)
           End Try

@@ -13,7 +13,7 @@ Class incorrectSyntax : Inherits Exception
   Public Sub New(ByVal _cmd As String)
     ' The message quotes the command name, for example: Incorrect command Syntax entered for
     ' "print".
-    MyBase.New("Incorrect command Syntax entered for " & Chr(34) & _cmd & Chr(34))
+    MyBase.New("Incorrect command Syntax entered for " & ControlChars.Quote & _cmd & ControlChars.Quote)
     Me.cmd = _cmd
   End Sub
 
